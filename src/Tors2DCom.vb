@@ -89,18 +89,18 @@ Module Tors2DCom
     Sub AxisValueTreat(ByRef xbuf() As Single, ByRef ybuf() As Single)
         ' X,Y 座標値の下位桁を丸める
         Dim i, j, kind, nb As Integer
-        Dim olen, zb, xadd, yadd As Single
+        Dim olen, zb As Single
         ReDim KdrawElem(Nelem)
         For i = 1 To Nelem
             KdrawElem(i) = 1
         Next
         zb = 1.2
         Kaxis = 0
-        ' This also sets Kaxis, XaxisMin and YaxisMin for the display conversions. xadd and yadd
-        ' receive the maxima.
-        AxisCheck2D(Kaxis, 1, Nelem, zb, XaxisMin, xadd, YaxisMin, yadd)
-        olen = xadd - XaxisMin
-        zb = yadd - YaxisMin
+        ' This also sets Kaxis and the axis range XaxisMin..XaxisMax, YaxisMin..YaxisMax, which
+        ' NSecLength reads.
+        AxisCheck2D(Kaxis, 1, Nelem, zb, XaxisMin, XaxisMax, YaxisMin, YaxisMax)
+        olen = XaxisMax - XaxisMin
+        zb = YaxisMax - YaxisMin
         If zb > olen Then olen = zb
         ' The step is 1/50000 of the larger span.
         zb = olen * 0.00002
@@ -352,6 +352,32 @@ Module Tors2DCom
         Next
         ff.Close()
     End Sub
+
+    Function DfileInputCheck(ByVal fxx As String) As Boolean
+        ' データファイル読み込み（読めないときは元のモデルに戻す）
+        Dim t As String = Title
+        Dim np, ne, ng, nd As Integer
+        Dim gs, tm As Single
+        Dim nn(,) As Integer = NNelem
+        Dim xo() As Single = X, yo() As Single = Y
+        np = Npoint : ne = Nelem : ng = Ngaus : nd = Ndim : gs = Gshear : tm = TMoment
+        ' DfileInputU leaves Npoint alone when it refuses the file after its own message.
+        Npoint = -1
+        Try
+            DfileInputU(fxx)
+        Catch ex As Exception
+            If TypeOf ex Is IOException Or TypeOf ex Is UnauthorizedAccessException Then
+                MsgBox("入力データファイルが開けません！", MsgBoxStyle.OkOnly, "オープンエラー")
+            Else
+                MsgBox("入力データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            End If
+            Npoint = -1
+        End Try
+        If Npoint >= 0 Then Return True
+        Title = t : Npoint = np : Nelem = ne : Ngaus = ng : Ndim = nd : Gshear = gs : TMoment = tm
+        NNelem = nn : X = xo : Y = yo
+        Return False
+    End Function
 
     Sub DfileOutU(ByVal fxx As String)
         ' Ｕ，Ｖデータファイル書き込み
@@ -660,6 +686,21 @@ Module Tors2DCom
                 i = i + 1
             End If
         Loop Until i >= Npoint
+    End Sub
+
+    Sub ModelResize(ByVal np As Integer, ByVal ne As Integer)
+        ' 節点数・要素数の変更（収まる範囲のデータは残す）
+        Dim i, j As Integer
+        Dim nn(ne, 8) As Integer
+        For i = 1 To Min(ne, Nelem)
+            For j = 1 To 8
+                nn(i, j) = NNelem(i, j)
+            Next
+        Next
+        NNelem = nn
+        ReDim Preserve X(np), Y(np)
+        Npoint = np
+        Nelem = ne
     End Sub
 
     ''' <summary>

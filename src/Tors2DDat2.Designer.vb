@@ -78,7 +78,7 @@ Partial Class Tors2DDat2
         '
         'DataGrid1
         '
-        Me.DataGrid1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        Me.DataGrid1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.ColumnHeader
         Me.DataGrid1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGrid1.Location = New System.Drawing.Point(16, 56)
         Me.DataGrid1.Name = "DataGrid1"
