@@ -623,8 +623,6 @@ Public Class Elem2DDraw
         gr.DrawImage(PictureBox1.Image, 20, 60, 600, 450)
 
 
-        gr.Dispose()
-
     End Sub
 
     Private Sub Elem2DDraw_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd

@@ -15,6 +15,8 @@ Friend Module TestHelp
             Answerer = New Timer()
             Answerer.Interval = 200
         End If
+        ' Restarted so the timer ticks on this test's thread.
+        Answerer.Stop()
         Answerer.Start()
     End Sub
 
@@ -23,11 +25,40 @@ Friend Module TestHelp
         For Each f As Form In Application.OpenForms
             If f.GetType().Name.Contains("MessageBox") Then boxes.Add(f)
         Next
+        ' A file dialog takes the name it was given, once no message box is open over it.
+        If boxes.Count = 0 Then
+            For Each f As Form In Application.OpenForms
+                If f.GetType().Name = "DialogForm" AndAlso f.AcceptButton IsNot Nothing Then boxes.Add(f)
+            Next
+        End If
         For Each f As Form In boxes
             Captions.Add(f.Text)
-            f.DialogResult = Answer
+            If f.GetType().Name = "DialogForm" Then
+                ' Clicked after this tick, so the timer can answer what the click opens.
+                Dim b = f.AcceptButton
+                f.BeginInvoke(New MethodInvoker(AddressOf b.PerformClick))
+            Else
+                f.DialogResult = Answer
+            End If
         Next
     End Sub
+
+    ''' <summary>The last opened form of type T.</summary>
+    Function Opened(Of T As Form)() As T
+        Dim found As T = Nothing
+        For Each f As Form In Application.OpenForms
+            If TypeOf f Is T Then found = f
+        Next
+        Return found
+    End Function
+
+    ''' <summary>The main menu, shown as at the start; the settings folder is then set back to dir.</summary>
+    Function OpenMenu(ByVal dir As String) As Tors2DMenu
+        Dim m As New Tors2DMenu
+        m.Show()
+        DirOpen = dir
+        Return m
+    End Function
 
     ''' <summary>A new empty folder, made the settings folder DirOpen, with no model loaded.</summary>
     Function NewDir() As String
