@@ -194,8 +194,9 @@ Public Class Tors2DPos1
                     pv(i) = tv(i)
                 Next
                 n = 3
-                ClipLevel(n, px, py, pv, Level(k - 1), 1)
-                ClipLevel(n, px, py, pv, Level(k), -1)
+                ' The end bands also take what the centre values reach beyond the range.
+                If k > 1 Then ClipLevel(n, px, py, pv, Level(k - 1), 1)
+                If k < NDisp Then ClipLevel(n, px, py, pv, Level(k), -1)
                 If n >= 3 Then
                     For i = 1 To n
                         Xdraw(i) = px(i)
