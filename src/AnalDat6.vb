@@ -15,12 +15,11 @@ Partial Public Class AnalDat6
             Exit Sub
         End If
         Fm = TextBox1.Text
+        FileName(Fm, Stn1)
 
         If InOut = 0 Then
             ' A refused or unreadable file leaves the model as it was.
             If Not DfileInputCheck(Fm) Then Exit Sub
-            FileName(Fm, Stn1)
-            Fy = Stn1 + ".rep"
         Else
             If Nelem < 1 Or Npoint < 1 Then
                 MsgBox("構造データが入力されていません！", , "データエラー")
@@ -28,11 +27,12 @@ Partial Public Class AnalDat6
             End If
             ' The old file is kept beside the new one as name.bak.
             If KdataBackup > 0 And System.IO.File.Exists(Fm) Then
-                FileName(Fm, Stn1)
                 System.IO.File.Copy(Fm, Stn1 + ".bak", True)
             End If
             DfileOutU(Fm)
         End If
+        ' The result file name follows the input file name.
+        Fy = Stn1 + ".rep"
         KdataChange = 0
 
         UFileB(0) = Fm

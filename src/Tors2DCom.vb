@@ -627,10 +627,9 @@ Module Tors2DCom
     Sub FileName(ByVal fxx As String, ByRef fxb As String)
         ' フルファイル名の分解
         Dim i As Integer
-        ' The cut is made at the first period anywhere in the string, including one in a folder
-        ' name.
-        i = InStr(fxx, ".")
-        If i > 0 Then
+        ' Only the extension of the file's own name is cut; a name without one is kept whole.
+        i = InStrRev(fxx, ".")
+        If i > InStrRev(fxx, "\") And i > InStrRev(fxx, "/") Then
             fxb = Microsoft.VisualBasic.Left(fxx, i - 1)
         Else
             fxb = fxx
@@ -1097,7 +1096,7 @@ JUMP2:
         ' 表示ファイルリストへの追加
         Dim i, ic, j As Integer
         ic = 0
-        For i = 2 To 6
+        For i = 1 To 6
             ' UFileB(0) is the new entry, and slots 1..6 hold the list, newest first. Example:
             ' list A,B,C with C in slot 0 becomes C,A,B. A new name D gives D,A,B,C, and a sixth
             ' entry would drop off.

@@ -98,9 +98,8 @@ Public Class Tors2DDat2
             Exit Sub
         End If
 
-        ' Line feeds are dropped, so CRLF and bare CR both end a line; text broken only by LF
-        ' becomes a single line.
-        Dim Ges As String = Clipboard.GetText().Replace(ControlChars.Lf, "")
+        ' CRLF, bare CR and bare LF each end a line.
+        Dim Ges As String = Clipboard.GetText().Replace(vbCrLf, vbCr).Replace(ControlChars.Lf, ControlChars.Cr)
         Dim DelimPara As Char() = {Chr(13)}  '段落チェック
         ' A comma always moves to the next cell, so it can never act as a decimal separator.
         Dim DelimWord As Char() = {Chr(9), ","c}             '次のセルに移るためのデリミタ

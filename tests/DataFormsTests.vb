@@ -16,7 +16,9 @@ Public Class DataFormsTests
 
     <Fact>
     Sub ReadFromTheMenu()
-        Dim d = NewDir()
+        ' The result file is named from the file's own name, not from a period in its folder.
+        Dim d = Path.Combine(NewDir(), "v1.2")
+        Directory.CreateDirectory(d)
         Dim m = OpenMenu(d)
         WriteRect(Path.Combine(d, "a.dat"), 1, 1, 2, 2)
         KdataChange = 1
@@ -43,6 +45,7 @@ Public Class DataFormsTests
         File.WriteAllText(b, "old")
         KdataBackup = 1
         ClickAnalDat6(m, m.MenuFile3, b)
+        Assert.Equal(Path.Combine(d, "b.rep"), Fy)
         Assert.Equal("old", File.ReadAllText(Path.Combine(d, "b.bak")))
         KdataBackup = 0
         ClickAnalDat6(m, m.MenuFile3, a)
@@ -72,6 +75,8 @@ Public Class DataFormsTests
         ClickAnalDat6(m, m.UseFileB1, Nothing)
         Assert.Equal(b, Fm)
         Assert.Equal(4, Nelem)
+        ' The file already at the top is listed once.
+        Assert.Equal({b}, File.ReadAllLines(Path.Combine(d, "Tors2UFileB.tmp")))
         m.Close()
     End Sub
 
@@ -146,6 +151,34 @@ Public Class EntryTests
         Assert.Equal(7, NNelem(1, 7))
         Assert.Equal(2.0F, X(5))
         Assert.Equal(1.0F, Y(8))
+        m.Close()
+    End Sub
+
+    <Fact>
+    Sub PasteOfLfEndedLinesFillsARowEach()
+        Dim d = NewDir()
+        Dim m = OpenMenu(d)
+        WriteRect(Path.Combine(d, "a.dat"), 1, 1, 2, 2)
+        AnswerDialogs(DialogResult.OK)
+        DfileInputU(Path.Combine(d, "a.dat"))
+        Dim nn = CType(NNelem.Clone(), Integer(,))
+        m.MenuFile1.PerformClick()
+        Opened(Of Tors2DDat1)().Button1.PerformClick()
+        Dim g = Opened(Of Tors2DDat2)()
+        Dim text = ""
+        For r As Integer = 1 To 2
+            For j As Integer = 1 To 8
+                text &= nn(r, j) & If(j < 8, vbTab, vbLf)
+            Next
+        Next
+        Clipboard.SetText(text)
+        g.DataGrid1.CurrentCell = g.DataGrid1(1, 2)
+        g.Button4.PerformClick()
+        For j As Integer = 1 To 8
+            Assert.Equal(nn(1, j), NNelem(3, j))
+            Assert.Equal(nn(2, j), NNelem(4, j))
+        Next
+        g.Close()
         m.Close()
     End Sub
 
