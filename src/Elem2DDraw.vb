@@ -16,6 +16,8 @@ Public Class Elem2DDraw
     Dim DrawRatio As Single
     Dim Xm0, Ym0, Xm1, Ym1 As Single
     Dim Xmb, Ymb As Single
+    ' Press point of a left-button drag, the fixed corner of the selection.
+    Dim Xma, Yma As Single
     Dim Xmove, Ymove As Single
     Dim XYfocus As Rectangle
     ''' <summary>
@@ -120,6 +122,7 @@ Public Class Elem2DDraw
         ' The draw area must be set before the bitmap is rebuilt at the new size and redrawn.
         DrawAreaSet()
 
+        PicImage.Dispose()
         PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
         InitDrawExe()
@@ -249,6 +252,11 @@ Public Class Elem2DDraw
         KE2Store(Nstore) = KE2
         KdispStore(Nstore) = KnumDisp
         KsizeStore(Nstore) = KnumSize
+
+        FNT1.Dispose()
+        FNTb.Dispose()
+        Fntc.Dispose()
+        dd.Dispose()
 
         Application.DoEvents()
 
@@ -396,6 +404,8 @@ Public Class Elem2DDraw
 
                 Xmb = e.X
                 Ymb = e.Y
+                Xma = e.X
+                Yma = e.Y
 
                 Xmouse(1) = Xmb
                 Ymouse(1) = Ymb
@@ -408,6 +418,8 @@ Public Class Elem2DDraw
                                     And e.X < PictureBox1.Width And e.Y < PictureBox1.Height Then
                 Xm0 = e.X
                 Ym0 = e.Y
+                Xm1 = e.X
+                Ym1 = e.Y
             End If
         End If
     End Sub
@@ -434,6 +446,9 @@ Public Class Elem2DDraw
                 Xmb = e.X
                 Ymb = e.Y
 
+                ' The ordering below may have moved the press point to slot 2, so it is put back.
+                Xmouse(1) = Xma
+                Ymouse(1) = Yma
                 Xmouse(2) = Xmb
                 Ymouse(2) = Ymb
 
@@ -495,7 +510,8 @@ Public Class Elem2DDraw
         Dim Kmemo() As Integer
         Dim gr As System.Drawing.Graphics
 
-        If e.Button = Windows.Forms.MouseButtons.Left Then
+        ' Only a drag selects a region; a plain click leaves KmouseDrag at 1.
+        If e.Button = Windows.Forms.MouseButtons.Left And KmouseDrag > 1 Then
 
             gr = PictureBox1.CreateGraphics()
             Flag = 0
@@ -551,6 +567,7 @@ Public Class Elem2DDraw
                 ' Refits the axis range to the selected elements.
                 InitFlag = 0
 
+                PicImage.Dispose()
                 PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
 
                 InitDrawExe()
@@ -641,6 +658,7 @@ Public Class Elem2DDraw
             ' Refits the axis range to the new picture size.
             InitFlag = 0
 
+            PicImage.Dispose()
             PicImage = New Bitmap(PictureBox1.Width, PictureBox1.Height)
             PictureBox1.Image = PicImage
 

@@ -1246,6 +1246,8 @@ Public Class Tors2DCal3
         Next i
 
         pic1.Dispose()
+        fnt.Dispose()
+        mybrush.Dispose()
 
     End Sub
 
@@ -1294,6 +1296,8 @@ Public Class Tors2DCal3
         Next i
 
         pic1.Dispose()
+        fnt.Dispose()
+        mybrush.Dispose()
 
     End Sub
 
@@ -1455,6 +1459,8 @@ Public Class Tors2DCal3
         MsgBox(s1, vbOKOnly, "計算確認")
         ' Graphics の破棄
         pic1.Dispose()
+        fnt.Dispose()
+        mybrush.Dispose()
 
         Me.Close()
 

@@ -464,6 +464,7 @@ Module Tors2DCom
         yg = yb + 1
         gr.DrawString(aa, fnt, Brushes.White, xg, yg)
         gr.DrawString(aa, fnt, Brushes.Purple, xb, yb)
+        fnt.Dispose()
     End Sub
 
     Sub DrawScale(ByRef icheck As Integer, ByVal dpixb As Single, ByVal _
@@ -845,6 +846,7 @@ Module Tors2DCom
         Next
         gr.FillPolygon(solidBr, pointBuf)
         If kind > 0 Then gr.DrawPolygon(Pens.Black, pointBuf)
+        solidBr.Dispose()
     End Sub
 
     Sub PnumImproveNew(ByRef mb As Integer, ByVal mbx As Integer, _

@@ -39,6 +39,12 @@ Public Class Tors2DMenu
 	End Sub
 
 	Private Sub UFileBOpen(ByVal i As Integer)
+		Dim kh As Integer
+
+		' The same unsaved-data check as the read menu comes first.
+		DataStoreCheck(kh)
+		If kh = 7 Then Exit Sub
+
 		' Fm must be set before AnalDat6 opens; InOut 0 is the same mode the read menu uses.
 		Fm = UFileB(i)
 		InOut = 0

@@ -7,33 +7,39 @@ Partial Public Class Tors2DPost
         Dim wrSt As System.IO.StreamReader 'Read
 
         wrSt = New System.IO.StreamReader(Tors2DCom.Fy)
-        'Title，CalcRes 
-        Str1 = wrSt.ReadLine()
-        Tors2DCom.Title = wrSt.ReadLine()
-        ' The first line of the file is skipped and the second is taken as the title.
-        Tors2DCom.CalcRes = Tors2DCom.Title
-
-        Do
+        Try
+            'Title，CalcRes 
             Str1 = wrSt.ReadLine()
-        Loop While Str1 <> "＊＊ 断面定数 ＊＊"
+            Tors2DCom.Title = wrSt.ReadLine()
+            ' The first line of the file is skipped and the second is taken as the title.
+            Tors2DCom.CalcRes = Tors2DCom.Title
 
-        Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
-        ' The fixed counts of 18 and 5 lines assume the result file layout after each marker.
-        For I = 1 To 18
-            Str1 = wrSt.ReadLine()
+            Do
+                Str1 = wrSt.ReadLine()
+                ' A file without the marker ends in an error, not in a search past its end.
+                If Str1 Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop While Str1 <> "＊＊ 断面定数 ＊＊"
+
             Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
-        Next I
-        Do
-            Str1 = wrSt.ReadLine()
-        Loop While Str1 <> "＜最大値データ＞"
+            ' The fixed counts of 18 and 5 lines assume the result file layout after each marker.
+            For I = 1 To 18
+                Str1 = wrSt.ReadLine()
+                Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
+            Next I
+            Do
+                Str1 = wrSt.ReadLine()
+                If Str1 Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop While Str1 <> "＜最大値データ＞"
 
-        Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
-        For I = 1 To 5
-            Str1 = wrSt.ReadLine()
             Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
-        Next I
-        Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr
-        wrSt.Close()
+            For I = 1 To 5
+                Str1 = wrSt.ReadLine()
+                Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
+            Next I
+            Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr
+        Finally
+            wrSt.Close()
+        End Try
 
         Str1 = Tors2DCom.CalcRes + Tors2DCom.Cr + Tors2DCom.Cr + _
                 "クリップボードにコピーしますか？"
@@ -58,61 +64,65 @@ Partial Public Class Tors2DPost
         Dim wrWriter As System.IO.StreamWriter 'Write
         wrSt = New System.IO.StreamReader(fyy)
         wrWriter = New System.IO.StreamWriter(fxx)
-        '＊＊ 剪断応力 ＊＊
-        Do
+        Try
+            '＊＊ 剪断応力 ＊＊
+            Do
+                Stn1 = wrSt.ReadLine()
+                ' A file without the marker ends in an error, not in a search past its end.
+                If Stn1 Is Nothing Then Throw New System.IO.EndOfStreamException()
+                wrWriter.WriteLine(Stn1)
+            Loop While Stn1 <> "＊＊ 剪断応力 ＊＊"
+            'ヘッダー
             Stn1 = wrSt.ReadLine()
             wrWriter.WriteLine(Stn1)
-        Loop While Stn1 <> "＊＊ 剪断応力 ＊＊"
-        'ヘッダー
-        Stn1 = wrSt.ReadLine()
-        wrWriter.WriteLine(Stn1)
-        '座標別最大値
-        For J = 1 To Tors2DCom.Npoint
-            ' One row per point is expected, so the result file must have been made from the same
-            ' input data as Npoint.
-            Stn1 = wrSt.ReadLine()
-            '次を追加
-            aryTxt = Stn1.Split(CChar(","))
-            ' The first column is replaced by the running number, columns 1 to 3 are rounded, and
-            ' any further columns are dropped.
-            Stn1 = Str(J)
-            For I = 1 To 3
-                AN = CSng(aryTxt(I))
-                Tors2DCom.RoundTreat(kind, nx, AN)
-                Stn1 = Stn1 + ",  " + Str(AN)
+            '座標別最大値
+            For J = 1 To Tors2DCom.Npoint
+                ' One row per point is expected, so the result file must have been made from the
+                ' same input data as Npoint.
+                Stn1 = wrSt.ReadLine()
+                '次を追加
+                aryTxt = Stn1.Split(CChar(","))
+                ' The first column is replaced by the running number, columns 1 to 3 are rounded,
+                ' and any further columns are dropped.
+                Stn1 = Str(J)
+                For I = 1 To 3
+                    AN = CSng(aryTxt(I))
+                    Tors2DCom.RoundTreat(kind, nx, AN)
+                    Stn1 = Stn1 + ",  " + Str(AN)
+                Next I
+                wrWriter.WriteLine(Stn1)
+            Next J
+            '＜最大値データ＞、
+            'ヘッダー，ここは特殊な扱い
+            For I = 1 To 4
+                Stn1 = wrSt.ReadLine()
+                wrWriter.WriteLine(Stn1)
             Next I
-            wrWriter.WriteLine(Stn1)
-        Next J
-        '＜最大値データ＞、
-        'ヘッダー，ここは特殊な扱い
-        For I = 1 To 4
+
+
+            '３レコード
+            For I = 1 To 3
+                Stn1 = wrSt.ReadLine()
+                '次を追加
+                aryTxt = Stn1.Split(CChar(","))
+                AN = CSng(aryTxt(1))
+                Tors2DCom.RoundTreat(kind, nx, AN)
+                M = CInt(aryTxt(2))
+                Stn1 = aryTxt(0) + ",  "
+                ' Padding puts the value at column 11 and the integer at column 31; the integer is
+                ' kept without rounding.
+                Stn1 = Stn1 + Space((10 - Len(Stn1))) + Str(AN) + ",  "
+                Stn1 = Stn1 + Space((30 - Len(Stn1))) + Str(M)
+
+                wrWriter.WriteLine(Stn1)
+            Next I
+            'End of File
             Stn1 = wrSt.ReadLine()
-            wrWriter.WriteLine(Stn1)
-        Next I
-
-
-        '３レコード
-        For I = 1 To 3
-            Stn1 = wrSt.ReadLine()
-            '次を追加
-            aryTxt = Stn1.Split(CChar(","))
-            AN = CSng(aryTxt(1))
-            Tors2DCom.RoundTreat(kind, nx, AN)
-            M = CInt(aryTxt(2))
-            Stn1 = aryTxt(0) + ",  "
-            ' Padding puts the value at column 11 and the integer at column 31; the integer is
-            ' kept without rounding.
-            Stn1 = Stn1 + Space((10 - Len(Stn1))) + Str(AN) + ",  "
-            Stn1 = Stn1 + Space((30 - Len(Stn1))) + Str(M)
-
-            wrWriter.WriteLine(Stn1)
-        Next I
-        'End of File
-        Stn1 = wrSt.ReadLine()
-        wrWriter.WriteLine(Stn1) 'EOF
-
-        wrSt.Close()
-        wrWriter.Close()
+            wrWriter.WriteLine(Stn1) 'EOF
+        Finally
+            wrSt.Close()
+            wrWriter.Close()
+        End Try
 
     End Sub
 
@@ -128,22 +138,27 @@ Partial Public Class Tors2DPost
         Dim wrSt As System.IO.StreamReader 'Read
         wrSt = New System.IO.StreamReader(Tors2DCom.Fy)
 
-        Do
+        Try
+            Do
+                Stn1 = wrSt.ReadLine()
+                ' A file without the marker ends in an error, not in a search past its end.
+                If Stn1 Is Nothing Then Throw New System.IO.EndOfStreamException()
+            Loop While Stn1 <> "＜最大値データ＞"
+            ' The two lines after the marker are headers; the next three lines are the records.
             Stn1 = wrSt.ReadLine()
-        Loop While Stn1 <> "＜最大値データ＞"
-        ' The two lines after the marker are headers; the next three lines are the records.
-        Stn1 = wrSt.ReadLine()
-        Stn1 = wrSt.ReadLine()
-
-        TU = 0.0
-        For I = 1 To NumDim
-
             Stn1 = wrSt.ReadLine()
-            Dim aryTxt As String() = Stn1.Split(CChar(","))
-            U1 = Math.Abs(CSng(aryTxt(1)))
-            If U1 > TU Then TU = U1
-        Next
-        wrSt.Close()
+
+            TU = 0.0
+            For I = 1 To NumDim
+
+                Stn1 = wrSt.ReadLine()
+                Dim aryTxt As String() = Stn1.Split(CChar(","))
+                U1 = Math.Abs(CSng(aryTxt(1)))
+                If U1 > TU Then TU = U1
+            Next
+        Finally
+            wrSt.Close()
+        End Try
         '=============================================
         '得られた変位を見て端数処理の最小単位を決める
         '=============================================
@@ -238,17 +253,24 @@ Partial Public Class Tors2DPost
         ReDim Tors2DCom.Tf(Tors2DCom.Nall)
         '======================================
 
-        Select Case Tors2DCom.KindPost
-            Case 1  '等高線作成ボタンが ON の場合
-                'Tors2DPos1 ページセット
-                Dim frmTors2DPos1 As New Tors2DPos1
-                frmTors2DPos1.Show()
-            Case 2  '解析結果の端数処理ボタンが ON の場合
-                ResDataTreat()
-            Case 3  '解析結果を表示ボタンが ON の場合
-                ResDataKeyDisp()
+        Try
+            Select Case Tors2DCom.KindPost
+                Case 1  '等高線作成ボタンが ON の場合
+                    'Tors2DPos1 ページセット
+                    Dim frmTors2DPos1 As New Tors2DPos1
+                    frmTors2DPos1.Show()
+                Case 2  '解析結果の端数処理ボタンが ON の場合
+                    ResDataTreat()
+                Case 3  '解析結果を表示ボタンが ON の場合
+                    ResDataKeyDisp()
 
-        End Select
+            End Select
+        Catch ex As System.IO.EndOfStreamException
+            ' The result file lacks a marker that the rounding or the key values look for.
+            Tors2DCom.KfileOK = 0
+            MsgBox("結果データファイルを読み込めません！", MsgBoxStyle.OkOnly, "ファイルエラー")
+            Exit Sub
+        End Try
         Me.Close()
 
     End Sub

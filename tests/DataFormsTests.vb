@@ -71,6 +71,14 @@ Public Class DataFormsTests
         ClickAnalDat6(m, m.MenuFile3, b)
         Assert.Equal({b}, File.ReadAllLines(Path.Combine(d, "Tors2UFileB.tmp")))
         Assert.Equal(1, KnewUFileB)
+        ' Unsaved edits are warned of first, and a No keeps them.
+        KdataChange = 1
+        AnswerDialogs(DialogResult.No)
+        Dim before = Opened(Of AnalDat6)()
+        m.UseFileB1.PerformClick()
+        Assert.Equal({"データ変更の警告"}, Captions)
+        Assert.Same(before, Opened(Of AnalDat6)())
+        KdataChange = 0
         Nelem = 0
         ClickAnalDat6(m, m.UseFileB1, Nothing)
         Assert.Equal(b, Fm)

@@ -11,6 +11,12 @@ Public Class DrawTests
         Return Opened(Of Elem2DDraw)()
     End Function
 
+    ''' <summary>Sends the picture a mouse event as the mouse itself would.</summary>
+    Private Sub Mouse(ByVal f As Elem2DDraw, ByVal what As String, ByVal b As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod("OnMouse" & what, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(f.PictureBox1, {New MouseEventArgs(b, 1, x, y, 0)})
+    End Sub
+
     <Fact>
     Sub DrawsTheModelInItsPlace()
         Dim f = OpenDrawing(NewDir())
@@ -25,6 +31,23 @@ Public Class DrawTests
         XYCalc2(Kaxis, xb, yb)
         Assert.True(bmp.GetPixel(CInt(xa), CInt(ya)).GetBrightness() < 0.5)
         Assert.Equal(1.0F, bmp.GetPixel(CInt(xb), CInt(yb)).GetBrightness())
+        ' A click without a drag asks nothing; a drag up and to the left keeps the press point.
+        AnswerDialogs(DialogResult.No)
+        Mouse(f, "Down", MouseButtons.Left, 60, 60)
+        Mouse(f, "Up", MouseButtons.Left, 60, 60)
+        Mouse(f, "Down", MouseButtons.Left, 150, 150)
+        Mouse(f, "Move", MouseButtons.Left, 50, 50)
+        Mouse(f, "Move", MouseButtons.Left, 100, 110)
+        Mouse(f, "Up", MouseButtons.Left, 100, 110)
+        Assert.Equal({"画像の拡大"}, Captions)
+        Assert.Equal({100.0F, 150.0F, 110.0F, 150.0F}, {Xmouse(1), Xmouse(2), Ymouse(1), Ymouse(2)})
+        ' A middle click without a move leaves the earlier pan as it was.
+        Mouse(f, "Down", MouseButtons.Middle, 60, 60)
+        Mouse(f, "Move", MouseButtons.Middle, 110, 70)
+        Mouse(f, "Up", MouseButtons.Middle, 110, 70)
+        Mouse(f, "Down", MouseButtons.Middle, 150, 150)
+        Mouse(f, "Up", MouseButtons.Middle, 150, 150)
+        Assert.Equal(50.0F, GetType(Elem2DDraw).GetField("Xmove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
         f.Close()
     End Sub
 

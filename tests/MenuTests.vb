@@ -56,6 +56,13 @@ Public Class MenuTests
         Assert.Equal({"解析結果の主要値表示"}, Captions)
         Assert.Contains("サンブナンの捩り定数," & Str(Val(ResValue(Fy, "サンブナンの捩り定数"))), CalcRes)
         Assert.Contains("τmax", CalcRes)
+        ' A file without the section constants is reported, not searched past its end.
+        File.WriteAllLines(Fy, {"title", "x"})
+        m.MenuPostKD.PerformClick()
+        AnswerDialogs(DialogResult.OK)
+        Opened(Of Tors2DPost)().Button1.PerformClick()
+        Assert.Equal({"ファイルエラー"}, Captions)
+        Opened(Of Tors2DPost)().Close()
         m.Close()
     End Sub
 
@@ -82,6 +89,17 @@ Public Class MenuTests
         Assert.Equal(" 8,   1,   1,   1.414", res(10))
         Assert.Equal("τx,        .123,               1", res(15))
         Assert.Equal("END", res(18))
+        ' Files without the maximum or the stress marker are reported and left as they were.
+        For Each cut In {"＜最大値データ＞", "＊＊ 剪断応力 ＊＊"}
+            Dim part = rows.Where(Function(r) r <> cut).ToArray()
+            File.WriteAllLines(Fy, part)
+            m.MenuPostM.PerformClick()
+            AnswerDialogs(DialogResult.Yes)
+            Opened(Of Tors2DPost)().Button1.PerformClick()
+            Assert.Equal("ファイルエラー", Captions.Last())
+            Assert.Equal(part, File.ReadAllLines(Fy))
+            Opened(Of Tors2DPost)().Close()
+        Next
         m.Close()
     End Sub
 
