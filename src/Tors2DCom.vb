@@ -294,9 +294,8 @@ Module Tors2DCom
         If KdataChange <= 0 Then Exit Sub
         ahh = Fm & "ファイルが変更されていますが、保存なしでよいですか？"
         ix = MsgBox(ahh, MsgBoxStyle.YesNo, "データ変更の警告")
-        ' 6 is the Yes result. Clearing the flag stops the prompt from repeating. ix stays 0 when
-        ' nothing is unsaved.
-        If ix = 6 Then KdataChange = 0
+        ' Clearing the flag stops the prompt from repeating. ix stays 0 when nothing is unsaved.
+        If ix = MsgBoxResult.Yes Then KdataChange = 0
     End Sub
 
     Sub DfileInputU(ByVal fxx As String)

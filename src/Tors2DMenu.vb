@@ -43,7 +43,7 @@ Public Class Tors2DMenu
 
 		' The same unsaved-data check as the read menu comes first.
 		DataStoreCheck(kh)
-		If kh = 7 Then Exit Sub
+		If kh = MsgBoxResult.No Then Exit Sub
 
 		' Fm must be set before AnalDat6 opens; InOut 0 is the same mode the read menu uses.
 		Fm = UFileB(i)
@@ -117,9 +117,9 @@ Public Class Tors2DMenu
 		Dim kh As Integer
 
 		DataStoreCheck(kh)
-		' A result of 7 from DataStoreCheck cancels the action; the same check guards the
+		' A No from DataStoreCheck cancels the action; the same check guards the
 		' analysis, post-processing and exit.
-		If kh = 7 Then Exit Sub
+		If kh = MsgBoxResult.No Then Exit Sub
 
 		InOut = 0
 		Dim AnalDat6 As New AnalDat6
@@ -205,7 +205,7 @@ Public Class Tors2DMenu
         Dim kh As Integer
 
         DataStoreCheck(kh)
-        If kh = 7 Then Exit Sub
+        If kh = MsgBoxResult.No Then Exit Sub
 
         Dim Frm As New Tors2DCalc
         Frm.Show()
@@ -217,7 +217,7 @@ Public Class Tors2DMenu
         Dim kh As Integer
 
         DataStoreCheck(kh)
-        If kh = 7 Then Exit Sub
+        If kh = MsgBoxResult.No Then Exit Sub
 
         ' KindPost picks the Tors2DPost view: 1 contour plot, 2 rounded results, 3 key results.
         KindPost = 1
@@ -231,7 +231,7 @@ Public Class Tors2DMenu
         Dim kh As Integer
 
         DataStoreCheck(kh)
-        If kh = 7 Then Exit Sub
+        If kh = MsgBoxResult.No Then Exit Sub
 
         KindPost = 2
         Dim Frm As New Tors2DPost
@@ -244,7 +244,7 @@ Public Class Tors2DMenu
         Dim kh As Integer
 
         DataStoreCheck(kh)
-        If kh = 7 Then Exit Sub
+        If kh = MsgBoxResult.No Then Exit Sub
 
         KindPost = 3
         Dim Frm As New Tors2DPost
@@ -256,7 +256,7 @@ Public Class Tors2DMenu
         Dim kh As Integer
 
         DataStoreCheck(kh)
-        If kh = 7 Then Exit Sub
+        If kh = MsgBoxResult.No Then Exit Sub
 
         End
 
