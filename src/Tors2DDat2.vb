@@ -100,9 +100,9 @@ Public Class Tors2DDat2
 
         ' CRLF, bare CR and bare LF each end a line.
         Dim Ges As String = Clipboard.GetText().Replace(vbCrLf, vbCr).Replace(ControlChars.Lf, ControlChars.Cr)
-        Dim DelimPara As Char() = {Chr(13)}  '段落チェック
+        Dim DelimPara As Char() = {ControlChars.Cr}  '段落チェック
         ' A comma always moves to the next cell, so it can never act as a decimal separator.
-        Dim DelimWord As Char() = {Chr(9), ","c}             '次のセルに移るためのデリミタ
+        Dim DelimWord As Char() = {ControlChars.Tab, ","c}             '次のセルに移るためのデリミタ
         Dim Sline() As String = Ges.Split(DelimPara)
         Dim Iline, Itrgt As Integer
 
@@ -252,8 +252,8 @@ Public Class Tors2DDat2
             Exit Sub
         End If
 
-        Dim Tors2DDat3 As New Tors2DDat1
-        Tors2DDat3.Show()
+        Dim Tors2DDat1 As New Tors2DDat1
+        Tors2DDat1.Show()
         Me.Close()
     End Sub
 
