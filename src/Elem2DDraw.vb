@@ -155,10 +155,10 @@ Public Class Elem2DDraw
         KnumSb = KnumSize * 1.2 + 0.5
 
         'フォント定義
-        FNT1 = New Font("ＭＳ ゴシック", CSng(KnumSize))
-        FNTb = New Font("ＭＳ ゴシック", CSng(KnumSb), FontStyle.Bold)
+        FNT1 = New Font("ＭＳ ゴシック", KnumSize)
+        FNTb = New Font("ＭＳ ゴシック", KnumSb, FontStyle.Bold)
         Dim Fntc As Font = New Font("ＭＳ ゴシック", 10)
-        Dim dd As Brush = New SolidBrush(Color.Black)
+        Dim mybrush As Brush = New SolidBrush(Color.Black)
 
         Xdpi = gr.DpiX
         Ydpi = gr.DpiY
@@ -181,7 +181,7 @@ Public Class Elem2DDraw
             Strng = Strng + "      ＜右直角回転で表示＞"
         End If
 
-        gr.DrawString(Strng, Fntc, dd, 10, 10)
+        gr.DrawString(Strng, Fntc, mybrush, 10, 10)
 
 
         For K7 = KE1 To KE2
@@ -195,7 +195,7 @@ Public Class Elem2DDraw
                 K8 = NNelem(K7, 8)
                 XS1 = X(K8)
                 YS1 = Y(K8)
-                Call XYcalc2(Kaxis, XS1, YS1)
+                Call XYCalc2(Kaxis, XS1, YS1)
 
                 For K9 = 1 To 8
 
@@ -207,10 +207,10 @@ Public Class Elem2DDraw
                     YS0 = YS0 + Y(K2)
                     XNode = X(K2)
                     YNode = Y(K2)
-                    Call XYcalc2(Kaxis, XNode, YNode)
+                    Call XYCalc2(Kaxis, XNode, YNode)
 
                     ' Nodes shared by elements get their number drawn once per element.
-                    If KnumDisp > 0 Then gr.DrawString(LTrim(K2), FNT1, dd, XNode, YNode)
+                    If KnumDisp > 0 Then gr.DrawString(LTrim(K2), FNT1, mybrush, XNode, YNode)
 
                     gr.DrawLine(System.Drawing.Pens.Black, XS1, YS1, XNode, YNode)
                     XS1 = XNode
@@ -221,8 +221,8 @@ Public Class Elem2DDraw
                 If KnumDisp > 0 Then
                     XS0 = XS0 / 8
                     YS0 = YS0 / 8
-                    Call XYcalc2(Kaxis, XS0, YS0)
-                    gr.DrawString(LTrim(K7), FNTb, dd, XS0, YS0)
+                    Call XYCalc2(Kaxis, XS0, YS0)
+                    gr.DrawString(LTrim(K7), FNTb, mybrush, XS0, YS0)
                 End If
 
             End If
@@ -256,41 +256,41 @@ Public Class Elem2DDraw
         FNT1.Dispose()
         FNTb.Dispose()
         Fntc.Dispose()
-        dd.Dispose()
+        mybrush.Dispose()
 
         Application.DoEvents()
 
     End Sub
 
     Private Sub DrawFocusRect2()
-        Dim nn As Rectangle
-        Dim ms11, ms22 As Point
+        Dim rect As Rectangle
+        Dim p1, p2 As Point
 
         ' Orders the corners so the frame's width and height are never negative.
         If Xmouse(1) <= Xmouse(2) Then
-            ms11.X = Xmouse(1)
-            ms22.X = Xmouse(2)
+            p1.X = Xmouse(1)
+            p2.X = Xmouse(2)
         Else
-            ms11.X = Xmouse(2)
-            ms22.X = Xmouse(1)
+            p1.X = Xmouse(2)
+            p2.X = Xmouse(1)
         End If
         If Ymouse(1) <= Ymouse(2) Then
-            ms11.Y = Ymouse(1)
-            ms22.Y = Ymouse(2)
+            p1.Y = Ymouse(1)
+            p2.Y = Ymouse(2)
         Else
-            ms11.Y = Ymouse(2)
-            ms22.Y = Ymouse(1)
+            p1.Y = Ymouse(2)
+            p2.Y = Ymouse(1)
         End If
 
         ' DrawReversibleFrame works in screen coordinates and inverts pixels, so drawing the same
         ' frame twice erases it.
-        ms11 = PictureBox1.PointToScreen(ms11)
-        ms22 = PictureBox1.PointToScreen(ms22)
-        nn.X = ms11.X
-        nn.Y = ms11.Y
-        nn.Width = ms22.X - ms11.X
-        nn.Height = ms22.Y - ms11.Y
-        ControlPaint.DrawReversibleFrame(nn, Color.DarkGray, FrameStyle.Dashed)
+        p1 = PictureBox1.PointToScreen(p1)
+        p2 = PictureBox1.PointToScreen(p2)
+        rect.X = p1.X
+        rect.Y = p1.Y
+        rect.Width = p2.X - p1.X
+        rect.Height = p2.Y - p1.Y
+        ControlPaint.DrawReversibleFrame(rect, Color.DarkGray, FrameStyle.Dashed)
 
     End Sub
 
@@ -626,13 +626,13 @@ Public Class Elem2DDraw
         Dim gr As System.Drawing.Graphics = e.Graphics
         Dim Fnthead As Font = New Font("ＭＳ ゴシック", 12)
         Dim Fntc As Font = New Font("ＭＳ ゴシック", 10)
-        Dim dd As Brush = New SolidBrush(Color.Black)
+        Dim mybrush As Brush = New SolidBrush(Color.Black)
 
-        gr.DrawString(Title, Fnthead, dd, 20, 20)
+        gr.DrawString(Title, Fnthead, mybrush, 20, 20)
 
         If Kaxis > 0 Then
             Strng = "    ＜右直角回転で表示＞"
-            gr.DrawString(Strng, Fntc, dd, 20, 40)
+            gr.DrawString(Strng, Fntc, mybrush, 20, 40)
         End If
 
         ' Always prints the unzoomed bitmap in a 600 x 450 box, so a full-screen bitmap is scaled
