@@ -88,7 +88,7 @@ Module Tors2DCom
 
     Sub AxisValueTreat(ByRef xbuf() As Single, ByRef ybuf() As Single)
         ' X,Y 座標値の下位桁を丸める
-        Dim i, j, kind, nb As Integer
+        Dim i, kind, nb As Integer
         Dim olen, zb As Single
         ReDim KdrawElem(Nelem)
         For i = 1 To Nelem
@@ -142,8 +142,8 @@ Module Tors2DCom
 
     Sub DataCheck(ByVal kdisp As Integer, ByRef num As Integer)
         ' データのエラーチェック
-        Dim i, j, k, ka, kb, kh As Integer
-        Dim zb, xl, yl As Single, ah, ss As String
+        Dim i, j, k, ka, kb As Integer
+        Dim xl, yl As Single, ah, ss As String
         ' abuf holds at most 10 messages, in slots 1..10. The first four checks add at most four.
         ' Every later increment is followed by a stop at num=10, so slot 11 is never written.
         Dim abuf(10) As String
@@ -301,7 +301,6 @@ Module Tors2DCom
     Sub DfileInputU(ByVal fxx As String)
         ' Ｕ，Ｖデータファイル読み込み
         Dim i, j As Integer
-        Dim ah As String
         Dim ff As StreamReader = New StreamReader(fxx)
         Dim fileData = ff.ReadLine().Split(",")
         ' The header is checked before any global is assigned, so a rejected file leaves the
@@ -548,7 +547,7 @@ Module Tors2DCom
 
     Sub ElemSearch2(ByRef k1 As Integer, ByRef k2 As Integer)
         ' 表示する領域に含まれる要素を探索
-        Dim i, j, k, kfirst, klast, km, num As Integer
+        Dim i, j, k, kfirst, klast, num As Integer
         Dim dpx, dpy As Single
         Dim kc() As Integer
         ReDim kc(Nelem)
@@ -639,7 +638,7 @@ Module Tors2DCom
     Sub MiniSort2(ByVal kind As Integer, ByRef nsort() As Integer, ByVal work() As Single, _
           ByVal xbuf() As Single, ByVal ybuf() As Single)
         ' 座標値が等しい場合の整理(節点座標データ)
-        Dim i, j, k, nt, kc, kt, ng, nb, na As Integer
+        Dim i, j, k, nt, ng, nb, na As Integer
         Dim ah As Single
         Dim ia(10) As Integer
         Dim zb(10) As Single
@@ -1053,7 +1052,7 @@ JUMP2:
 
     Sub TimCal(ByVal ktim As Integer, ByRef timn As String)
         ' 時分秒計算
-        Dim tx, zb As Single
+        Dim tx As Single
         Dim ih, im, ix As Single
         Dim tinow As Date
         tinow = Now

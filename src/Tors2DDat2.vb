@@ -193,7 +193,6 @@ Public Class Tors2DDat2
 
     Private Sub PDatDisp()
         Dim I As Integer
-        Dim Cname As String
         Dim Pnum As New DataTable
 
         Label1.Text = "節点データの入力"
