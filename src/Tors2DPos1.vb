@@ -259,17 +259,17 @@ Public Class Tors2DPos1
         Label1.Text = Title
 
         ' ＊＊ 剪断応力 ＊＊, a header, then one "node, τx, τy, τmax" row per node.
-        Dim wrSt As New System.IO.StreamReader(Fy)
+        Dim rdReader As New System.IO.StreamReader(Fy)
         Do
-            Stn1 = wrSt.ReadLine()
+            Stn1 = rdReader.ReadLine()
         Loop Until Stn1 Is Nothing OrElse Stn1 = "＊＊ 剪断応力 ＊＊"
-        Stn1 = wrSt.ReadLine()
+        Stn1 = rdReader.ReadLine()
         Do
-            Stn1 = wrSt.ReadLine()
+            Stn1 = rdReader.ReadLine()
             If Stn1 Is Nothing OrElse Stn1.Split(",").Length <> 4 Then Exit Do
             rows.Add(Stn1)
         Loop
-        wrSt.Close()
+        rdReader.Close()
 
         If rows.Count <> Npoint Then
             MsgBox("解析結果ファイルの節点数が入力データと違います！", MsgBoxStyle.OkOnly, "データエラー")

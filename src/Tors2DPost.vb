@@ -4,18 +4,18 @@ Partial Public Class Tors2DPost
 
         Dim Str1 As String = ""
         Dim I As Integer
-        Dim wrSt As System.IO.StreamReader 'Read
+        Dim rdReader As System.IO.StreamReader 'Read
 
-        wrSt = New System.IO.StreamReader(Tors2DCom.Fy)
+        rdReader = New System.IO.StreamReader(Tors2DCom.Fy)
         Try
             'Title，CalcRes 
-            Str1 = wrSt.ReadLine()
-            Tors2DCom.Title = wrSt.ReadLine()
+            Str1 = rdReader.ReadLine()
+            Tors2DCom.Title = rdReader.ReadLine()
             ' The first line of the file is skipped and the second is taken as the title.
             Tors2DCom.CalcRes = Tors2DCom.Title
 
             Do
-                Str1 = wrSt.ReadLine()
+                Str1 = rdReader.ReadLine()
                 ' A file without the marker ends in an error, not in a search past its end.
                 If Str1 Is Nothing Then Throw New System.IO.EndOfStreamException()
             Loop While Str1 <> "＊＊ 断面定数 ＊＊"
@@ -23,22 +23,22 @@ Partial Public Class Tors2DPost
             Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
             ' The fixed counts of 18 and 5 lines assume the result file layout after each marker.
             For I = 1 To 18
-                Str1 = wrSt.ReadLine()
+                Str1 = rdReader.ReadLine()
                 Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
             Next I
             Do
-                Str1 = wrSt.ReadLine()
+                Str1 = rdReader.ReadLine()
                 If Str1 Is Nothing Then Throw New System.IO.EndOfStreamException()
             Loop While Str1 <> "＜最大値データ＞"
 
             Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
             For I = 1 To 5
-                Str1 = wrSt.ReadLine()
+                Str1 = rdReader.ReadLine()
                 Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr + Str1
             Next I
             Tors2DCom.CalcRes = Tors2DCom.CalcRes + Tors2DCom.Cr
         Finally
-            wrSt.Close()
+            rdReader.Close()
         End Try
 
         Str1 = Tors2DCom.CalcRes + Tors2DCom.Cr + Tors2DCom.Cr + _
@@ -59,29 +59,29 @@ Partial Public Class Tors2DPost
         Dim AN As Single
         Dim M As Integer
 
-        Dim wrSt As System.IO.StreamReader 'Read
+        Dim rdReader As System.IO.StreamReader 'Read
         Dim aryTxt As String() 'array version
         Dim wrWriter As System.IO.StreamWriter 'Write
-        wrSt = New System.IO.StreamReader(fyy)
+        rdReader = New System.IO.StreamReader(fyy)
         wrWriter = New System.IO.StreamWriter(fxx)
         Try
             '＊＊ 剪断応力 ＊＊
             Do
-                Stn1 = wrSt.ReadLine()
+                Stn1 = rdReader.ReadLine()
                 ' A file without the marker ends in an error, not in a search past its end.
                 If Stn1 Is Nothing Then Throw New System.IO.EndOfStreamException()
                 wrWriter.WriteLine(Stn1)
             Loop While Stn1 <> "＊＊ 剪断応力 ＊＊"
             'ヘッダー
-            Stn1 = wrSt.ReadLine()
+            Stn1 = rdReader.ReadLine()
             wrWriter.WriteLine(Stn1)
             '座標別最大値
             For J = 1 To Tors2DCom.Npoint
                 ' One row per point is expected, so the result file must have been made from the
                 ' same input data as Npoint.
-                Stn1 = wrSt.ReadLine()
+                Stn1 = rdReader.ReadLine()
                 '次を追加
-                aryTxt = Stn1.Split(CChar(","))
+                aryTxt = Stn1.Split(","c)
                 ' The first column is replaced by the running number, columns 1 to 3 are rounded,
                 ' and any further columns are dropped.
                 Stn1 = Str(J)
@@ -95,16 +95,16 @@ Partial Public Class Tors2DPost
             '＜最大値データ＞、
             'ヘッダー，ここは特殊な扱い
             For I = 1 To 4
-                Stn1 = wrSt.ReadLine()
+                Stn1 = rdReader.ReadLine()
                 wrWriter.WriteLine(Stn1)
             Next I
 
 
             '３レコード
             For I = 1 To 3
-                Stn1 = wrSt.ReadLine()
+                Stn1 = rdReader.ReadLine()
                 '次を追加
-                aryTxt = Stn1.Split(CChar(","))
+                aryTxt = Stn1.Split(","c)
                 AN = CSng(aryTxt(1))
                 Tors2DCom.RoundTreat(kind, nx, AN)
                 M = CInt(aryTxt(2))
@@ -117,10 +117,10 @@ Partial Public Class Tors2DPost
                 wrWriter.WriteLine(Stn1)
             Next I
             'End of File
-            Stn1 = wrSt.ReadLine()
+            Stn1 = rdReader.ReadLine()
             wrWriter.WriteLine(Stn1) 'EOF
         Finally
-            wrSt.Close()
+            rdReader.Close()
             wrWriter.Close()
         End Try
 
@@ -135,29 +135,29 @@ Partial Public Class Tors2DPost
 
         Stn1 = ""
 
-        Dim wrSt As System.IO.StreamReader 'Read
-        wrSt = New System.IO.StreamReader(Tors2DCom.Fy)
+        Dim rdReader As System.IO.StreamReader 'Read
+        rdReader = New System.IO.StreamReader(Tors2DCom.Fy)
 
         Try
             Do
-                Stn1 = wrSt.ReadLine()
+                Stn1 = rdReader.ReadLine()
                 ' A file without the marker ends in an error, not in a search past its end.
                 If Stn1 Is Nothing Then Throw New System.IO.EndOfStreamException()
             Loop While Stn1 <> "＜最大値データ＞"
             ' The two lines after the marker are headers; the next three lines are the records.
-            Stn1 = wrSt.ReadLine()
-            Stn1 = wrSt.ReadLine()
+            Stn1 = rdReader.ReadLine()
+            Stn1 = rdReader.ReadLine()
 
             TU = 0.0
             For I = 1 To NumDim
 
-                Stn1 = wrSt.ReadLine()
-                Dim aryTxt As String() = Stn1.Split(CChar(","))
+                Stn1 = rdReader.ReadLine()
+                Dim aryTxt As String() = Stn1.Split(","c)
                 U1 = Math.Abs(CSng(aryTxt(1)))
                 If U1 > TU Then TU = U1
             Next
         Finally
-            wrSt.Close()
+            rdReader.Close()
         End Try
         '=============================================
         '得られた変位を見て端数処理の最小単位を決める
@@ -170,8 +170,7 @@ Partial Public Class Tors2DPost
         '＜最大値データ＞について行う
         '=============================================
         Tors2DCom.KfileOK = 0
-        Fxx = "すべてのファイル(*.*)|*.*|計算結果ファイル(*."
-        SaveFileDialog1.Filter = Fxx & "rep)|*.rep"
+        SaveFileDialog1.Filter = "すべてのファイル(*.*)|*.*|計算結果ファイル(*.rep)|*.rep"
         SaveFileDialog1.FilterIndex = 2
         SaveFileDialog1.FileName = Tors2DCom.Fy
         SaveFileDialog1.CreatePrompt = True
@@ -181,8 +180,7 @@ Partial Public Class Tors2DPost
         ' stays 0 when the user cancels and nothing is written.
         If Tors2DCom.KfileOK > 0 Then
             Fyy = SaveFileDialog1.FileName
-            Fxx = _
-            Tors2DCom.DirOpen & "ResFileBuf.dat"
+            Fxx = Tors2DCom.DirOpen & "ResFileBuf.dat"
             ' The rounded copy goes to a buffer file first, because the default save name is the
             ' result file itself and it cannot be read and rewritten at once.
             ResFileMakeU(Tors2DCom.Fy, Fxx, Kpw, Npw)
@@ -204,10 +202,8 @@ Partial Public Class Tors2DPost
         Dim Msg1, Fzz As String
         Dim I, Ighost As Integer
 
-        Tors2DCom.Fm = _
-        TextBox1.Text
-        Tors2DCom.Fy = _
-        TextBox2.Text
+        Tors2DCom.Fm = TextBox1.Text
+        Tors2DCom.Fy = TextBox2.Text
 
         ' Each file is opened and closed only to check it can be read, before any shared value is
         ' changed.
@@ -309,11 +305,9 @@ Partial Public Class Tors2DPost
 
     Private Sub Button4_Click _
  (ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim Stn1 As String
 
         Tors2DCom.KfileOK = 0
-        Stn1 = "すべてのファイル(*.*)|*.*|計算結果ファイル(*."
-        OpenFileDialog1.Filter = Stn1 & "rep)|*.rep"
+        OpenFileDialog1.Filter = "すべてのファイル(*.*)|*.*|計算結果ファイル(*.rep)|*.rep"
         OpenFileDialog1.FilterIndex = 2
 
         If TextBox2.Text <> "" Then
