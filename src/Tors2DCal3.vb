@@ -727,7 +727,6 @@ Public Class Tors2DCal3
         Dim m As Integer
         Dim dxds, dyds, dxdt, dydt As Single   ' 一時作業用他
         Dim drx1, drx2, dry1, dry2 As Single ' 作業用
-        Dim errTitle As String
         '  ガウス点の座標の計算
         XG(kg) = 0
         YG(kg) = 0
@@ -752,8 +751,7 @@ Public Class Tors2DCal3
         ' terminates the whole application at once, so the later calculation and output steps do
         ' not run.
         If dj <= 0 Then
-            errTitle = "計算実行エラー"
-            MsgBox("要素" & LTrim(Str(ie)) & "（ガウス点" & LTrim(Str(kg)) & "）でヤコビアン面積が負か０になりました。", vbOKOnly, errTitle)
+            MsgBox("要素" & LTrim(Str(ie)) & "（ガウス点" & LTrim(Str(kg)) & "）でヤコビアン面積が負か０になりました。", vbOKOnly, "計算実行エラー")
             End
         End If
         '   逆行列J * d(ベクトルNi)/ d(s,t)
@@ -1315,10 +1313,8 @@ Public Class Tors2DCal3
         '   Tk(,),Tf()             : 全体剛性マトリクス（帯行列）と荷重ベクトル
         ' 内部変数 
         '   i,j,n1,n2,nx           : 組み入れ位置の決定
-        '   ef1,ek1                : 作業用変数
 
         Dim i, j, n1, n2, nx As Integer    ' 作業用
-        Dim ef1, ek1 As Single       ' 作業用
 
         For j = 1 To Nvar
             For i = j To Nvar
@@ -1334,16 +1330,12 @@ Public Class Tors2DCal3
                 ' Band storage puts the diagonal in column 1 and entry (n1, n2) in column n2 - n1
                 ' + 1. For example, (5, 7) goes to Tk(5, 3). This requires n2 - n1 < Mband, which
                 ' the renumbering must guarantee.
-                ek1 = Tk(n1, n2 - n1 + 1)
-                ek1 = ek1 + Ek(j, i)
-                Tk(n1, n2 - n1 + 1) = ek1
+                Tk(n1, n2 - n1 + 1) = Tk(n1, n2 - n1 + 1) + Ek(j, i)
             Next i
             '    kind>0 の時は荷重項も加算する
             If kind > 0 Then
                 n1 = NPrefer(j)
-                ef1 = Tf(n1)
-                ef1 = ef1 + Ef(j)
-                Tf(n1) = ef1
+                Tf(n1) = Tf(n1) + Ef(j)
             End If
         Next j
 
