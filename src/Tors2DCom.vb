@@ -539,7 +539,6 @@ Module Tors2DCom
             KdrawElem(k) = 1
         Next
         Dim zb, xadd, yadd As Single
-        KnumDisp = 0
         zb = 1.2
         Kaxis = 0
         AxisCheck2D(Kaxis, 1, Nelem, zb, XaxisMin, xadd, YaxisMin, yadd)
