@@ -111,8 +111,8 @@ Partial Public Class Tors2DPost
                 Stn1 = aryTxt(0) + ",  "
                 ' Padding puts the value at column 11 and the integer at column 31; the integer is
                 ' kept without rounding.
-                Stn1 = Stn1 + Space((10 - Len(Stn1))) + Str(AN) + ",  "
-                Stn1 = Stn1 + Space((30 - Len(Stn1))) + Str(M)
+                Stn1 = Stn1 + Space(10 - Len(Stn1)) + Str(AN) + ",  "
+                Stn1 = Stn1 + Space(30 - Len(Stn1)) + Str(M)
 
                 wrWriter.WriteLine(Stn1)
             Next I
