@@ -1,4 +1,4 @@
-' Jobs that run in the main menu itself or in Tors2DPost: start, settings, data check, key results, quit.
+' What runs in the main menu itself or in Tors2DPost: start, settings, data check, key results, quit.
 Public Class MenuTests
 
     <Fact>
